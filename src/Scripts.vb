@@ -5,10 +5,7 @@ Public Class Scripts
     ''' Adds the js as a script block to the head of the current page, once per key and request.
     ''' </summary>
     Public Shared Sub RegisterBlockHeader(js As String, key As String)
-        If HttpContext.Current.Items(key) IsNot Nothing Then Return
-        HttpContext.Current.Items(key) = True
-        Dim page = DirectCast(HttpContext.Current.Handler, System.Web.UI.Page)
-        page.Header.Controls.Add(New System.Web.UI.LiteralControl("<script type=""text/javascript"">" & js & "</script>"))
+        Common.AddToHeader("<script type=""text/javascript"">" & js & "</script>", key)
     End Sub
 
     ''' <summary>
