@@ -10,7 +10,7 @@
         <p>Upload an image to get its thumbnail.</p>
         <asp:FileUpload ID="Upload" runat="server" />
         <asp:Button ID="UploadButton" runat="server" Text="Upload" OnClick="UploadButton_Click" />
-        <p><asp:Image ID="Thumbnail" runat="server" Visible="false" AlternateText="Thumbnail" /></p>
+        <p><asp:Image ID="Thumbnail" runat="server" Visible="false" EnableViewState="false" AlternateText="Thumbnail" /></p>
     </form>
 </body>
 </html>
