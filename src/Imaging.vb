@@ -47,14 +47,12 @@ Public Class Imaging
             ' Short side over long side, so the ratio is always between 0 and 1.
             Dim aspectRatio As System.Double = CType(System.Math.Min(thumbImage.Width, thumbImage.Height), System.Double) / CType(System.Math.Max(thumbImage.Width, thumbImage.Height), System.Double)
             If thumbImage.Width > thumbImage.Height Then
-                height = Convert.ToInt32(height * aspectRatio)
+                height = System.Math.Max(1, Convert.ToInt32(height * aspectRatio))
             Else
-                width = Convert.ToInt32(width * aspectRatio)
+                width = System.Math.Max(1, Convert.ToInt32(width * aspectRatio))
             End If
         End If
 
-        ' Bitmap rejects a zero size, so a very thin image such as 1000x1 into 100x100 gives
-        ' height 0 and throws here.
         Dim thumb As New Bitmap(width, height)
         Using g As Graphics = Graphics.FromImage(thumb)
             g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
@@ -80,9 +78,9 @@ Public Class Imaging
         Else
             Dim aspectRatio As System.Double = CType(System.Math.Min(thumbImage.Width, thumbImage.Height), System.Double) / CType(System.Math.Max(thumbImage.Width, thumbImage.Height), System.Double)
             If thumbImage.Width > thumbImage.Height Then
-                height = Convert.ToInt32(height * aspectRatio)
+                height = System.Math.Max(1, Convert.ToInt32(height * aspectRatio))
             Else
-                width = Convert.ToInt32(width * aspectRatio)
+                width = System.Math.Max(1, Convert.ToInt32(width * aspectRatio))
             End If
         End If
 

@@ -97,8 +97,8 @@ Public Class InfoBox___OBSOLETE
     End Enum
 
     ''' <summary>
-    ''' Registers the bar styles and the showInfobox2 function. The infobox2 class name is
-    ''' fixed, whatever class names are passed in.
+    ''' Registers the bar styles and the showInfobox and showInfobox2 functions. The bar of
+    ''' showInfobox takes className_infobox; that of showInfobox2 the fixed infobox2 class.
     ''' </summary>
     Public Shared Sub Init(Optional speed As Double = 1, Optional className_infobox As String = "infobox", Optional className_info As String = "info", Optional className_error As String = "error", Optional bgImage_info As String = "", Optional bgImage_error As String = "")
         Dim css As New StringBuilder()
@@ -151,14 +151,13 @@ Public Class InfoBox___OBSOLETE
         End If
         css.Append("}")
 
-        js.Append(NL & "function showInfobox2(containerSelector, html, type, timeout) {")
+        js.Append(NL & "function showInfobox(html, type, timeout) { showInfobox2(null, html, type, timeout, '" & className_infobox & "'); }")
+        js.Append(NL & "function showInfobox2(containerSelector, html, type, timeout, className) {")
         js.Append(NL & "    if (type==0 && !parseInt(timeout)>0) timeout=3000;")
         js.Append(NL & "    var container = $(containerSelector);")
-        js.Append(NL & "    if (!container) container = $('form');")
-        js.Append(NL & "    if (!container) container = $('body');")
-        ' Adds the literal classes info and error, not the className_info and className_error
-        ' arguments.
-        js.AppendFormat(NL & "var $divInfoBox = $('<div/>').html(html).addClass('{0}').addClass(type==0?'{1}':'{2}')", className_infobox2, "info", "error")
+        js.Append(NL & "    if (!container.length) container = $('form');")
+        js.Append(NL & "    if (!container.length) container = $('body');")
+        js.AppendFormat(NL & "var $divInfoBox = $('<div/>').html(html).addClass(className || '{0}').addClass(type==0?'{1}':'{2}')", className_infobox2, className_info, className_error)
         js.Append(NL & "    container.prepend($divInfoBox);")
         ' Clicking the bar removes it immediately.
         js.Append(NL & "    $divInfoBox.click(function(){ $(this).hide('slow'); $(this).remove(); });")
@@ -173,10 +172,11 @@ Public Class InfoBox___OBSOLETE
     Public Shared Sub ShowInfobox(html As String, type As InfoBoxType, timeout As Double)
         Dim js As New StringBuilder()
 
-        ' Quotes become HTML entities so the text fits in a single-quoted literal and still
-        ' renders as quotes. Backslashes and line breaks are left as they are.
+        ' Quotes become HTML entities so the text still renders as quotes, then backslashes and
+        ' line breaks are escaped so it fits in a single-quoted literal.
         html = Replace(html, """", "&quot;")
         html = Replace(html, "'", "&#39;")
+        html = HttpUtility.JavaScriptStringEncode(html)
 
         js.Append("$(function(){")
         ' Seconds are converted to milliseconds, e.g. 2.5 becomes 2500.
@@ -198,6 +198,7 @@ Public Class InfoBox___OBSOLETE
 
         html = Replace(html, """", "&quot;")
         html = Replace(html, "'", "&#39;")
+        html = HttpUtility.JavaScriptStringEncode(html)
 
         js.Append("$(function(){")
         js.AppendFormat("showInfobox2('{0}', '{1}', {2}, {3});", containerClassName, html, CInt(type), timeout * 1000)

@@ -43,4 +43,14 @@ Public Class ImagingTests
         End Using
         Assert.Null(Imaging.ResizeImageBytes(New Byte() {}, 100, 100))
     End Sub
+
+    <Fact>
+    Public Sub ThinImagesKeepOnePixel()
+        Using thumb = Imaging.ResizeImage(New MemoryStream(Png(1000, 1)), 100, 100)
+            Assert.Equal(New Size(100, 1), thumb.Size)
+        End Using
+        Using thumb = Image.FromStream(New MemoryStream(Imaging.ResizeImageBytes(Png(1, 1000), 100, 100)))
+            Assert.Equal(New Size(1, 100), thumb.Size)
+        End Using
+    End Sub
 End Class

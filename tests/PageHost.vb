@@ -46,10 +46,10 @@ Public Class TestPage
             Case "infobox"
                 InfoBox___OBSOLETE.Init(className_info:="ok", className_error:="bad")
                 InfoBox___OBSOLETE.Init()
-                InfoBox___OBSOLETE.ShowInfobox("Saved", InfoBox___OBSOLETE.InfoBoxType.Info, 2.5)
+                InfoBox___OBSOLETE.ShowInfobox("Saved" & vbLf & "twice", InfoBox___OBSOLETE.InfoBoxType.Info, 2.5)
             Case "infobox2"
                 InfoBox___OBSOLETE.Init()
-                InfoBox___OBSOLETE.ShowInfobox2(".box", "It's ""wrong""", InfoBox___OBSOLETE.InfoBoxType.Error, 0)
+                InfoBox___OBSOLETE.ShowInfobox2(".box", "It's ""wrong""" & vbLf & "C:\temp", InfoBox___OBSOLETE.InfoBoxType.Error, 0)
         End Select
     End Sub
 End Class

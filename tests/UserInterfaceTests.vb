@@ -18,17 +18,19 @@ Public Class UserInterfaceTests
     End Sub
 
     <Fact>
-    Public Sub ShowInfoboxEmitsItsCallOnce()
+    Public Sub ShowInfoboxDefinesItsBarWithInitsClassesAndEmitsItsCallOnce()
         Dim html = PageHost.Render("job=infobox")
         Dim head = html.Substring(0, html.IndexOf("</head>"))
         Assert.Equal(1, Count(head, "<style type=""text/css"">.infobox {"))
-        Assert.Equal(1, Count(head, "function showInfobox2(containerSelector, html, type, timeout)"))
-        Assert.Equal(1, Count(html, "$(function(){showInfobox('Saved', 0, 2500);});"))
+        Assert.Contains("function showInfobox(html, type, timeout) { showInfobox2(null, html, type, timeout, 'infobox'); }", head)
+        Assert.Contains(".addClass(type==0?'ok':'bad')", head)
+        Assert.Equal(1, Count(html, "$(function(){showInfobox('Saved\ntwice', 0, 2500);});"))
     End Sub
 
     <Fact>
-    Public Sub ShowInfobox2EmitsItsCallWithTheQuotesAsEntities()
+    Public Sub ShowInfobox2EncodesTheMessageAndFallsBackWhenNothingMatches()
         Dim html = PageHost.Render("job=infobox2")
-        Assert.Equal(1, Count(html, "$(function(){showInfobox2('.box', 'It&#39;s &quot;wrong&quot;', 1, 0);});"))
+        Assert.Contains("if (!container.length) container = $('form');", html)
+        Assert.Equal(1, Count(html, "$(function(){showInfobox2('.box', 'It&#39;s &quot;wrong&quot;\nC:\\temp', 1, 0);});"))
     End Sub
 End Class
