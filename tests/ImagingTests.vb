@@ -25,12 +25,15 @@ Public Class ImagingTests
     End Sub
 
     <Fact>
-    Public Sub ResizeImageFitsTheLongSideAndNeverEnlarges()
+    Public Sub ResizeImageFitsTheLongSideNeverEnlargesAndKeepsOnePixel()
         Using thumb = Imaging.ResizeImage(New MemoryStream(Png(400, 200)), 100, 100)
             Assert.Equal(New Size(100, 50), thumb.Size)
         End Using
         Using thumb = Imaging.ResizeImage(New MemoryStream(Png(50, 20)), 100, 100)
             Assert.Equal(New Size(50, 20), thumb.Size)
+        End Using
+        Using thumb = Imaging.ResizeImage(New MemoryStream(Png(1000, 1)), 100, 100)
+            Assert.Equal(New Size(100, 1), thumb.Size)
         End Using
     End Sub
 
@@ -41,16 +44,9 @@ Public Class ImagingTests
             Assert.Equal(System.Drawing.Imaging.ImageFormat.Jpeg, thumb.RawFormat)
             Assert.Equal(New Size(50, 100), thumb.Size)
         End Using
-        Assert.Null(Imaging.ResizeImageBytes(New Byte() {}, 100, 100))
-    End Sub
-
-    <Fact>
-    Public Sub ThinImagesKeepOnePixel()
-        Using thumb = Imaging.ResizeImage(New MemoryStream(Png(1000, 1)), 100, 100)
-            Assert.Equal(New Size(100, 1), thumb.Size)
-        End Using
         Using thumb = Image.FromStream(New MemoryStream(Imaging.ResizeImageBytes(Png(1, 1000), 100, 100)))
             Assert.Equal(New Size(1, 100), thumb.Size)
         End Using
+        Assert.Null(Imaging.ResizeImageBytes(New Byte() {}, 100, 100))
     End Sub
 End Class
