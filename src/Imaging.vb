@@ -47,9 +47,9 @@ Public Class Imaging
             ' Short side over long side, so the ratio is always between 0 and 1.
             Dim aspectRatio As System.Double = CType(System.Math.Min(thumbImage.Width, thumbImage.Height), System.Double) / CType(System.Math.Max(thumbImage.Width, thumbImage.Height), System.Double)
             If thumbImage.Width > thumbImage.Height Then
-                height = System.Math.Max(1, Convert.ToInt32(height * aspectRatio))
+                height = System.Math.Max(1, Convert.ToInt32(width * aspectRatio))
             Else
-                width = System.Math.Max(1, Convert.ToInt32(width * aspectRatio))
+                width = System.Math.Max(1, Convert.ToInt32(height * aspectRatio))
             End If
         End If
 
@@ -78,9 +78,9 @@ Public Class Imaging
         Else
             Dim aspectRatio As System.Double = CType(System.Math.Min(thumbImage.Width, thumbImage.Height), System.Double) / CType(System.Math.Max(thumbImage.Width, thumbImage.Height), System.Double)
             If thumbImage.Width > thumbImage.Height Then
-                height = System.Math.Max(1, Convert.ToInt32(height * aspectRatio))
+                height = System.Math.Max(1, Convert.ToInt32(width * aspectRatio))
             Else
-                width = System.Math.Max(1, Convert.ToInt32(width * aspectRatio))
+                width = System.Math.Max(1, Convert.ToInt32(height * aspectRatio))
             End If
         End If
 
