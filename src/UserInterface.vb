@@ -79,7 +79,7 @@ Public Class DialogBox
         Dim page = DirectCast(HttpContext.Current.Handler, System.Web.UI.Page)
         ' Registering through ScriptManager is what lets the script run after an UpdatePanel
         ' partial postback.
-        System.Web.UI.ScriptManager.RegisterStartupScript(page, page.[GetType](), key, js.ToString, True)
+        System.Web.UI.ScriptManager.RegisterStartupScript(page, page.GetType(), key, js.ToString, True)
     End Sub
 End Class
 
@@ -186,7 +186,7 @@ Public Class InfoBox___OBSOLETE
         Dim key As String = String.Format("js_showinfobox_{0}", Common.NewGUID(8))
         Dim page = DirectCast(HttpContext.Current.Handler, System.Web.UI.Page)
         HelpersBrileVia.Scripts.RegStartupScript(js.ToString, key)
-        System.Web.UI.ScriptManager.RegisterStartupScript(page, page.[GetType](), key, js.ToString, True)
+        System.Web.UI.ScriptManager.RegisterStartupScript(page, page.GetType(), key, js.ToString, True)
     End Sub
 
     ''' <summary>
@@ -207,7 +207,7 @@ Public Class InfoBox___OBSOLETE
         Dim key As String = String.Format("js_showinfobox2_{0}", Common.NewGUID(8))
         Dim page = DirectCast(HttpContext.Current.Handler, System.Web.UI.Page)
         HelpersBrileVia.Scripts.RegStartupScript(js.ToString, key)
-        System.Web.UI.ScriptManager.RegisterStartupScript(page, page.[GetType](), key, js.ToString, True)
+        System.Web.UI.ScriptManager.RegisterStartupScript(page, page.GetType(), key, js.ToString, True)
     End Sub
 
 End Class
