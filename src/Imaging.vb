@@ -45,7 +45,7 @@ Public Class Imaging
             width = thumbImage.Width : height = thumbImage.Height
         Else
             ' Short side over long side, so the ratio is always between 0 and 1.
-            Dim aspectRatio As System.Double = CType(System.Math.Min(thumbImage.Width, thumbImage.Height), System.Double) / CType(System.Math.Max(thumbImage.Width, thumbImage.Height), System.Double)
+            Dim aspectRatio As Double = System.Math.Min(thumbImage.Width, thumbImage.Height) / System.Math.Max(thumbImage.Width, thumbImage.Height)
             If thumbImage.Width > thumbImage.Height Then
                 height = System.Math.Max(1, Convert.ToInt32(width * aspectRatio))
             Else
@@ -76,7 +76,7 @@ Public Class Imaging
         If thumbImage.Width <= width And thumbImage.Height <= height Then
             width = thumbImage.Width : height = thumbImage.Height
         Else
-            Dim aspectRatio As System.Double = CType(System.Math.Min(thumbImage.Width, thumbImage.Height), System.Double) / CType(System.Math.Max(thumbImage.Width, thumbImage.Height), System.Double)
+            Dim aspectRatio As Double = System.Math.Min(thumbImage.Width, thumbImage.Height) / System.Math.Max(thumbImage.Width, thumbImage.Height)
             If thumbImage.Width > thumbImage.Height Then
                 height = System.Math.Max(1, Convert.ToInt32(width * aspectRatio))
             Else
