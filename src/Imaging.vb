@@ -29,8 +29,8 @@ Public Class Imaging
     ''' renumbering that enum changes the result.
     ''' </summary>
     Public Shared Function FileIsImage(extension As String) As Boolean
-        Dim ext As Structures.UploadFile.FileTypes = GetFileType(extension)
-        Return (ext > 0 And ext < 21)
+        Dim fileType As Structures.UploadFile.FileTypes = GetFileType(extension)
+        Return (fileType > 0 And fileType < 21)
     End Function
 
     ''' <summary>
